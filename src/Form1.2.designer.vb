@@ -1,0 +1,63 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents serMasterRregNumHead As System.Windows.Forms.Label
+    Friend WithEvents serMasterRregNum As System.Windows.Forms.TextBox
+    Friend WithEvents serAutoReadBtn As System.Windows.Forms.Button
+    Friend WithEvents serSingleReadBtn As System.Windows.Forms.Button
+    Friend WithEvents serServerStatusLab As System.Windows.Forms.Label
+    Friend WithEvents serServerStatusHeadLab As System.Windows.Forms.Label
+    Friend WithEvents serSingleWriteBtn As System.Windows.Forms.Button
+    Friend WithEvents netServerStatusLab As System.Windows.Forms.Label
+    Friend WithEvents serNetworkStatusHeadLab As System.Windows.Forms.Label
+    Friend WithEvents networkDataGb As System.Windows.Forms.GroupBox
+    Friend WithEvents networkDataBinEntry As System.Windows.Forms.TextBox
+    Friend WithEvents networkDataDecEntry As System.Windows.Forms.TextBox
+    Friend WithEvents networkRegLv As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents networkMasterPan As System.Windows.Forms.Panel
+    Friend WithEvents netMasterWregGb As System.Windows.Forms.GroupBox
+    Friend WithEvents netSingleWriteBtn As System.Windows.Forms.Button
+    Friend WithEvents netMasterWvalueHead As System.Windows.Forms.Label
+    Friend WithEvents netMasterWvalue As System.Windows.Forms.TextBox
+    Friend WithEvents netMasterWregNumHead As System.Windows.Forms.Label
+    Friend WithEvents netMasterWregNum As System.Windows.Forms.TextBox
+    Friend WithEvents netMasterWaddHead As System.Windows.Forms.Label
+    Friend WithEvents netMasterWadd As System.Windows.Forms.TextBox
+    Friend WithEvents netMasterRregGb As System.Windows.Forms.GroupBox
+    Friend WithEvents netAutoReadBtn As System.Windows.Forms.Button
+    Friend WithEvents netSingleReadBtn As System.Windows.Forms.Button
+    Friend WithEvents netMasterRnumRegHead As System.Windows.Forms.Label
+    Friend WithEvents netMasterRadd As System.Windows.Forms.TextBox
+    Friend WithEvents netMasterRnumReg As System.Windows.Forms.TextBox
+    Friend WithEvents netMasterRaddHead As System.Windows.Forms.Label
+    Friend WithEvents netMasterRregNumHead As System.Windows.Forms.Label
+    Friend WithEvents netMasterRregNum As System.Windows.Forms.TextBox
+    Friend WithEvents networkSlavePan As System.Windows.Forms.Panel
+    Friend WithEvents netSlaveRregGb As System.Windows.Forms.GroupBox
+    Friend WithEvents netSlaveRnumRegHead As System.Windows.Forms.Label
+    Friend WithEvents netSlaveRnumReg As System.Windows.Forms.TextBox
+    Friend WithEvents netSlaveRregNumHead As System.Windows.Forms.Label
+    Friend WithEvents netSlaveRregNum As System.Windows.Forms.TextBox
+    Friend WithEvents netSlaveRaddHead As System.Windows.Forms.Label
+    Friend WithEvents netSlaveRadd As System.Windows.Forms.TextBox
+    Friend WithEvents netSlaveWregGb As System.Windows.Forms.GroupBox
+    Friend WithEvents netSlaveWdataLv As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader9 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents netSlaveWnumRegHead As System.Windows.Forms.Label
+    Friend WithEvents netSlaveWadd As System.Windows.Forms.TextBox
+    Friend WithEvents netSlaveWnumReg As System.Windows.Forms.TextBox
+    Friend WithEvents netSlaveWaddHead As System.Windows.Forms.Label
+    Friend WithEvents netSlaveWregNumHead As System.Windows.Forms.Label
+    Friend WithEvents netSlaveWregNum As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+
+End Class

@@ -1,0 +1,62 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents commSelectTab As System.Windows.Forms.TabControl
+    Friend WithEvents serialTab As System.Windows.Forms.TabPage
+    Friend WithEvents networkTab As System.Windows.Forms.TabPage
+    Friend WithEvents serialTypeCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents serialServerGB As System.Windows.Forms.GroupBox
+    Friend WithEvents baudCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents portCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents parityCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents serialAddrEntryHeadLab As System.Windows.Forms.Label
+    Friend WithEvents serialAddrEntry As System.Windows.Forms.TextBox
+    Friend WithEvents serialServerBtn As System.Windows.Forms.Button
+    Friend WithEvents guiTimer As System.Windows.Forms.Timer
+    Friend WithEvents networkServerGb As System.Windows.Forms.GroupBox
+    Friend WithEvents networkServerBtn As System.Windows.Forms.Button
+    Friend WithEvents networkAddrEntryHeadLab As System.Windows.Forms.Label
+    Friend WithEvents networkAddrEntry As System.Windows.Forms.TextBox
+    Friend WithEvents networkTypeCombo As System.Windows.Forms.ComboBox
+    Friend WithEvents ipEntryHeadLab As System.Windows.Forms.Label
+    Friend WithEvents ipEntry As System.Windows.Forms.TextBox
+    Friend WithEvents serialTimer As System.Windows.Forms.Timer
+    Friend WithEvents serialDataGb As System.Windows.Forms.GroupBox
+    Friend WithEvents serialRegLv As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents serSlaveRregGb As System.Windows.Forms.GroupBox
+    Friend WithEvents serSlaveWregGb As System.Windows.Forms.GroupBox
+    Friend WithEvents serialSlavePan As System.Windows.Forms.Panel
+    Friend WithEvents serSlaveRaddHead As System.Windows.Forms.Label
+    Friend WithEvents serSlaveRadd As System.Windows.Forms.TextBox
+    Friend WithEvents serSlaveRnumRegHead As System.Windows.Forms.Label
+    Friend WithEvents serSlaveRnumReg As System.Windows.Forms.TextBox
+    Friend WithEvents serSlaveRregNumHead As System.Windows.Forms.Label
+    Friend WithEvents serSlaveRregNum As System.Windows.Forms.TextBox
+    Friend WithEvents serSlaveWnumRegHead As System.Windows.Forms.Label
+    Friend WithEvents serSlaveWadd As System.Windows.Forms.TextBox
+    Friend WithEvents serSlaveWnumReg As System.Windows.Forms.TextBox
+    Friend WithEvents serSlaveWaddHead As System.Windows.Forms.Label
+    Friend WithEvents serSlaveWregNumHead As System.Windows.Forms.Label
+    Friend WithEvents serSlaveWregNum As System.Windows.Forms.TextBox
+    Friend WithEvents serSlaveWdataLv As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents serialDataDecEntry As System.Windows.Forms.TextBox
+    Friend WithEvents serialDataBinEntry As System.Windows.Forms.TextBox
+    Friend WithEvents serialMasterPan As System.Windows.Forms.Panel
+    Friend WithEvents serMasterWregGb As System.Windows.Forms.GroupBox
+    Friend WithEvents serMasterWvalueHead As System.Windows.Forms.Label
+    Friend WithEvents serMasterWvalue As System.Windows.Forms.TextBox
+    Friend WithEvents serMasterWregNumHead As System.Windows.Forms.Label
+    Friend WithEvents serMasterWregNum As System.Windows.Forms.TextBox
+    Friend WithEvents serMasterWaddHead As System.Windows.Forms.Label
+    Friend WithEvents serMasterWadd As System.Windows.Forms.TextBox
+    Friend WithEvents serMasterRregGb As System.Windows.Forms.GroupBox
+    Friend WithEvents serMasterRnumRegHead As System.Windows.Forms.Label
+    Friend WithEvents serMasterRadd As System.Windows.Forms.TextBox
+    Friend WithEvents serMasterRnumReg As System.Windows.Forms.TextBox
+    Friend WithEvents serMasterRaddHead As System.Windows.Forms.Label
+
+End Class
