@@ -8,10 +8,6 @@ Partial Public Class Form1
 #End Region
 
 #Region " Caret hide/display "
-    ''' <summary>
-    ''' Win32 caret call; its result is not checked.
-    ''' </summary>
-    Private Declare Function HideCaret Lib "user32.dll" (ByVal hWnd As IntPtr) As Boolean
 #End Region
 
 #Region " Main relay value write "

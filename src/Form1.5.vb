@@ -104,6 +104,7 @@ Partial Public Class Form1
                                 ' Rebuilding Text resets the caret, so it is put back one past
                                 ' where the digit went.
                                 ipEntry.SelectionStart = newOctetCharPos + 1   ' Move to the right if applicable
+                                ipEntry.SelectionLength = 0   ' Mono keeps the old selection length when Text is set
                                 e.SuppressKeyPress = True
                                 Exit Sub
                             Else

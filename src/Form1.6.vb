@@ -129,8 +129,8 @@ Partial Public Class Form1
             Dim testNum As Integer = CInt(netMasterRregNum.Text)
             If testNum < 65536 Then
                 '--- if the new value exceeds the maximum, reduce it so it does not
-                If F_netMasterReadCommand(2) > 65536 - F_netMasterReadCommand(1) Then
-                    F_netMasterReadCommand(2) = 65536 - F_netMasterReadCommand(1)
+                If F_netMasterReadCommand(2) > 65536 - testNum Then
+                    F_netMasterReadCommand(2) = 65536 - testNum
                     netMasterRnumReg.Text = F_netMasterReadCommand(2).ToString
                 End If
                 ' This is guarded because the list can hold fewer rows than the 0 to 65535 address
@@ -545,9 +545,11 @@ Partial Public Class Form1
 
             '--- make sure all registers are initialized to 0
             Dim i As Integer
+            serialRegLv.BeginUpdate()
             For i = 0 To UBound(Serial.LocalRegisters)
                 updateDataLv(serialRegLv, i, 0)
             Next i
+            serialRegLv.EndUpdate()
 
             '------------------------------------------------
             ' INIT NETWORK GUI
@@ -564,9 +566,11 @@ Partial Public Class Form1
             netMasterRnumReg.Text = F_netMasterReadCommand(2).ToString
 
             '--- make sure all registers are initialized to 0
+            networkRegLv.BeginUpdate()
             For i = 0 To UBound(Network.LocalRegisters)
                 updateDataLv(networkRegLv, i, 0)
             Next i
+            networkRegLv.EndUpdate()
 
             ' The timer is enabled only after all controls and defaults are set, because every
             ' tick reads the combo boxes and the register lists.
@@ -587,7 +591,8 @@ Partial Public Class Form1
             Serial.ShutdownServer()
             Network.ShutdownServer()
         End If
-        Application.Exit()
+        ' Mono raises FormClosing again from Application.Exit; only the first close calls it.
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 
 #End Region
