@@ -105,7 +105,7 @@ Partial Public Class Form1
                     ' it.
                     If serMasterRregNum.TextLength < 5 Then
                         ' The new digit is tested as if added at the end of the text.
-                        value = CInt(serMasterRregNum.Text & ChrW(e.KeyCode))
+                        value = CInt(serMasterRregNum.Text & keyDigit(e.KeyCode))
                         If value < 65536 Then
                             Exit Sub
                         Else
@@ -201,7 +201,7 @@ Partial Public Class Form1
                     ' The count box takes at most three digits, so typing never goes past 999 even
                     ' when the start would allow more.
                     If serMasterRnumReg.TextLength < 3 Then
-                        tempValue = CInt(serMasterRnumReg.Text & ChrW(e.KeyCode))
+                        tempValue = CInt(serMasterRnumReg.Text & keyDigit(e.KeyCode))
                         ' The limit counts the start register itself. Example: start 65530 allows
                         ' a count of at most 6, reading 65530 to 65535.
                         If tempValue <= 65536 - F_serMasterReadCommand(1) Then
@@ -328,7 +328,7 @@ Partial Public Class Form1
                 Case 48 To 57, 96 To 105 ' 0-9, number pad 0-9 input
                     If serMasterWregNum.SelectionLength = serMasterWregNum.TextLength Then Exit Sub ' Allow overwrite by entering number: select all then first number entered should overwrite
                     If serMasterWregNum.TextLength < 5 Then
-                        value = CInt(serMasterWregNum.Text & ChrW(e.KeyCode))
+                        value = CInt(serMasterWregNum.Text & keyDigit(e.KeyCode))
                         If value < 65536 Then
                             Exit Sub
                         Else
@@ -429,7 +429,7 @@ Partial Public Class Form1
                     If serMasterWvalue.SelectionLength = serMasterWvalue.TextLength Then Exit Sub ' Allow overwrite by entering number: select all then first number entered should overwrite
                     ' No length limit here; the signed 16-bit range is checked on the number
                     ' itself. Example: "3276" plus "8" gives 32768 and is clamped to 32767.
-                    value = CInt(serMasterWvalue.Text & ChrW(e.KeyCode))
+                    value = CInt(serMasterWvalue.Text & keyDigit(e.KeyCode))
                     If value < -32768 Then
                         serMasterWvalue.Text = "-32768"
                         serMasterWvalue.SelectAll()

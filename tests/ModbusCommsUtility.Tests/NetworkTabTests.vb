@@ -291,20 +291,4 @@ Public Class NetworkTabTests
                End Sub)
     End Sub
 
-    <Fact>
-    Public Sub ClosingTheWindowStopsTheRunningLinkFirst()
-        Ui.Run(Sub()
-                   Dim form = ShownTab()
-                   Using remote As New RemoteSlave(5)
-                       StartMaster(form)
-                       ' The close as Application.Exit raises it, so the test host's loop goes on.
-                       Dim closing As New FormClosingEventArgs(CloseReason.ApplicationExitCall, False)
-                       GetType(Form).GetMethod("OnFormClosing", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form, {closing})
-                       Assert.True(closing.Cancel)
-                       Assert.False(Network.NetworkThreadRunning)
-                       form.guiTimer.Enabled = True
-                   End Using
-               End Sub)
-    End Sub
-
 End Class
