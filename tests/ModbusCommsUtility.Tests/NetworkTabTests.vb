@@ -31,6 +31,8 @@ Public Class NetworkTabTests
         Ui.Run(Sub()
                    Dim form = ShownTab()
                    If form.networkServerBtn.Text = "Stop" Then form.networkServerBtn.PerformClick()
+                   ' A failed start leaves its error text; the next test starts offline.
+                   Network.NetworkCommStatus = "Offline"
                End Sub)
     End Sub
 

@@ -49,6 +49,8 @@ Public Class SerialTabTests
         Ui.Run(Sub()
                    Dim form = ShownTab()
                    If form.serialServerBtn.Text = "Stop" Then form.serialServerBtn.PerformClick()
+                   ' A failed start leaves its error text; the next test starts offline.
+                   Serial.SerialCommStatus = "Offline"
                End Sub)
     End Sub
 
