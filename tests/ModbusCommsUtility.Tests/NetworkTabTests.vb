@@ -59,7 +59,7 @@ Public Class NetworkTabTests
                    form.ipEntry.Focus()
                    form.ipEntry.SelectionStart = 0
                    form.ipEntry.SelectionLength = 0
-                   form.ipEntry.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form.ipEntry, {EventArgs.Empty})
+                   Ui.Click(form.ipEntry)
                    For Each key In {Keys.D1, Keys.D2, Keys.D7, Keys.OemPeriod, Keys.OemPeriod, Keys.OemPeriod, Keys.NumPad1}
                        Ui.Press(form.ipEntry, key)
                    Next
@@ -68,7 +68,7 @@ Public Class NetworkTabTests
                    Assert.Equal("127.0.0.1", Network.IpAddress)
                    ' An octet over 255 is held at 255.
                    form.ipEntry.SelectionStart = 4
-                   form.ipEntry.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form.ipEntry, {EventArgs.Empty})
+                   Ui.Click(form.ipEntry)
                    For Each key In {Keys.D2, Keys.D5, Keys.D6}
                        Ui.Press(form.ipEntry, key)
                    Next
@@ -213,7 +213,7 @@ Public Class NetworkTabTests
                    Ui.DoubleClickCell(form.networkRegLv, 41, 1)
                    Assert.True(form.networkDataBinEntry.Visible)
                    form.networkDataBinEntry.SelectionStart = 33
-                   form.networkDataBinEntry.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form.networkDataBinEntry, {EventArgs.Empty})
+                   Ui.Click(form.networkDataBinEntry)
                    Ui.Press(form.networkDataBinEntry, Keys.Enter)
                    Assert.Equal(1S, Network.LocalRegisters(41))
                    Assert.Equal("00000000 00000001|1", Ui.RowText(form.networkRegLv, 41))

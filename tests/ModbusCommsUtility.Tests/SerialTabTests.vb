@@ -227,7 +227,7 @@ Public Class SerialTabTests
                        Ui.DoubleClickCell(form.serialRegLv, 42, 1)
                        Assert.True(form.serialDataBinEntry.Visible)
                        form.serialDataBinEntry.SelectionStart = 33
-                       form.serialDataBinEntry.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form.serialDataBinEntry, {EventArgs.Empty})
+                       Ui.Click(form.serialDataBinEntry)
                        Ui.Press(form.serialDataBinEntry, Keys.Enter)
                        Assert.True(Ui.WaitFor(Function() remote.Table.Registers(42) = 1 AndAlso form.serialRegLv.Items(42).SubItems(2).Text = "1"))
                        form.serialServerBtn.PerformClick()
@@ -328,6 +328,7 @@ Public Class SerialTabTests
                        Assert.False(Network.NetworkThreadRunning OrElse Serial.SerialThreadRunning)
                        form.guiTimer.Enabled = True
                        Ui.WaitFor(Function() form.networkServerBtn.Text = "Start")
+                       Network.NetworkCommStatus = "Offline"
                    End Using
                End Sub)
     End Sub

@@ -69,6 +69,11 @@ Friend Module Ui
         Return Not args.SuppressKeyPress
     End Function
 
+    ''' <summary>Clicks a text box at its caret, as the mouse would.</summary>
+    Sub Click(target As TextBox)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Types text and Enter into an entry box, the way its key handler lets it through.</summary>
     Sub Enter(box As TextBox, text As String)
         box.Focus()
