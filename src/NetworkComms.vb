@@ -346,9 +346,9 @@ Public Class Network
             If (Not m_networkMasterServer Is Nothing) Then
                 If m_networkMasterServer.isOpen Then
                     Dim lastRead(2) As Integer
+                    lastRead(2) = m_masterReadCommand(2)
                     lastRead(0) = m_masterReadCommand(0)
                     lastRead(1) = m_masterReadCommand(1)
-                    lastRead(2) = m_masterReadCommand(2)
 
                     If m_masterWriteCommand(0) <> 0 Then
                         ret = m_networkMasterServer.writeSingleRegister(m_masterWriteCommand(0), m_masterWriteCommand(1), CShort(m_masterWriteCommand(2)))

@@ -446,9 +446,9 @@ Public Class Serial
                     ' Snapshot of the pending read, so a UI change during this pass cannot mix
                     ' fields from two requests.
                     Dim lastRead(2) As Integer
+                    lastRead(2) = m_masterReadCommand(2)
                     lastRead(0) = m_masterReadCommand(0)
                     lastRead(1) = m_masterReadCommand(1)
-                    lastRead(2) = m_masterReadCommand(2)
 
                     If m_masterWriteCommand(0) <> 0 Then
                         ' The value must fit in a Short (-32768 to 32767).

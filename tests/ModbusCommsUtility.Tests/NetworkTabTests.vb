@@ -287,7 +287,7 @@ Public Class NetworkTabTests
                        Ui.Enter(form.netMasterRregNum, "3")
                        Ui.Enter(form.netMasterRnumReg, "1")
                        form.netSingleReadBtn.PerformClick()
-                       Assert.True(Ui.WaitFor(Function() IO.File.Exists(log)))
+                       Assert.True(Ui.WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Length = 1))
                    End Using
                    Assert.EndsWith(", Success,readMultipleRegisters (Addr:5  StartReg:3  NumReg:1),33", IO.File.ReadAllText(log).TrimEnd())
                End Sub)
