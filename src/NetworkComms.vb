@@ -396,6 +396,9 @@ Public Class Network
                         CommLog.LogNetworkCommsInfo(m_networkCommStatus, lastRead, regArr)
                     End If
 
+                    ' The short sleep keeps an idle pass from spinning: a spinning pass allocates
+                    ' and keeps Mono's GC running, which starves the thread waiting for a reply.
+                    System.Threading.Thread.Sleep(1)
                     Return True
                 End If
             End If

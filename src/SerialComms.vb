@@ -508,6 +508,9 @@ Public Class Serial
                     End If
 
                     ' In master mode the worker stays alive even when nothing is pending.
+                    ' The short sleep keeps an idle pass from spinning: a spinning pass allocates
+                    ' and keeps Mono's GC running, which starves the thread waiting for a reply.
+                    System.Threading.Thread.Sleep(1)
                     Return True
                 End If
             End If

@@ -55,9 +55,9 @@ Namespace FieldTalk.Modbus.Master
         Private Function request(slaveAddr As Integer, pdu() As Byte, ByRef reply() As Byte) As Integer
             If slaveAddr < 0 OrElse slaveAddr > 255 Then Return ILLEGAL_ARGUMENT
             If Not isOpen Then Return NOT_OPEN
-            If m_sinceLast IsNot Nothing AndAlso m_sinceLast.ElapsedMilliseconds < pollDelay Then
-                Threading.Thread.Sleep(CInt(pollDelay - m_sinceLast.ElapsedMilliseconds))
-            End If
+            ' The clock is read once, so the sleep can never be -1 (Timeout.Infinite) or less.
+            Dim waitMs As Long = If(m_sinceLast Is Nothing, 0, pollDelay - m_sinceLast.ElapsedMilliseconds)
+            If waitMs > 0 Then Threading.Thread.Sleep(CInt(waitMs))
             Dim ret As Integer
             Try
                 ret = transceive(slaveAddr, pdu, reply)
