@@ -122,8 +122,9 @@ Partial Public Class Form1
             Dim newAddress As Integer
             newAddress = CInt(serialAddrEntry.Text)
             ' Zero is accepted only while Slave is selected. A master must address a device from 1
-            ' up. Text that is not a number makes CInt throw, and the handler returns False.
-            If newAddress >= 1 Or (newAddress >= 0 And serialTypeCombo.SelectedIndex = 2) Then
+            ' up, and no address goes past 247. Text that is not a number makes CInt throw, and
+            ' the handler returns False.
+            If (newAddress >= 1 Or (newAddress >= 0 And serialTypeCombo.SelectedIndex = 2)) And newAddress <= 247 Then
                 Serial.DeviceAddress = newAddress
             Else
                 serialAddrEntry.Text = Serial.DeviceAddress.ToString
@@ -365,7 +366,7 @@ Partial Public Class Form1
                     Else
                         Dim newValue As Integer
                         newValue = CInt(serialDataDecEntry.Text)
-                        If newValue >= -32768 And newValue <= 327670 Then
+                        If newValue >= -32768 And newValue <= 32767 Then
                             ' Master mode sends a write to the device: the row index is the
                             ' register number in element 1 and the value is in element 2. Slave
                             ' mode changes the local register and refreshes its row.

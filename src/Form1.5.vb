@@ -76,6 +76,8 @@ Partial Public Class Form1
                         ' With the whole address selected a digit starts a new one; the other
                         ' octets become 0 and the caret is left after the digit.
                         ipEntry.Text = keyDigit(e.KeyCode) & ".0.0.0" : ipEntry.SelectionStart = 1   ' Entire address selected: reset to first octect.
+                        F_ipOctetSelected = 0
+                        e.SuppressKeyPress = True
                         Exit Sub
                     Else
                         ' Typing over a fully selected octet starts it afresh; an empty octet with
@@ -268,9 +270,8 @@ Partial Public Class Form1
             ' returns False without restoring the box.
             newAddrInt = networkAddrEntry.Text
             ' Address 0 is accepted only when the type combo is at index 2, the slave setting; a
-            ' master needs 1 or more, which Start checks again. The upper limit of 247 is held
-            ' only by the key handler.
-            If newAddrInt >= 1 Or (newAddrInt >= 0 And networkTypeCombo.SelectedIndex = 2) Then
+            ' master needs 1 or more, which Start checks again. Neither goes past 247.
+            If (newAddrInt >= 1 Or (newAddrInt >= 0 And networkTypeCombo.SelectedIndex = 2)) And newAddrInt <= 247 Then
                 Network.DeviceAddress = newAddrInt
             Else
                 networkAddrEntry.Text = Network.DeviceAddress.ToString
@@ -545,7 +546,7 @@ Partial Public Class Form1
                         networkDataDecEntry.SelectAll()
                     Else
                         newInt = networkDataDecEntry.Text
-                        If newInt >= -32768 And newInt <= 327670 Then
+                        If newInt >= -32768 And newInt <= 32767 Then
                             ' A master sends the value to the device and the row updates when it
                             ' answers; otherwise the local register and its row change at once.
                             If networkTypeCombo.SelectedIndex = 1 Then

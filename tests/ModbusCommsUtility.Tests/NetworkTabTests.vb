@@ -75,11 +75,21 @@ Public Class NetworkTabTests
                    Assert.Equal("127.255.0.1", form.ipEntry.Text)
                    Ui.Enter(form.ipEntry, "300.1.1.1")
                    Assert.Equal("127.0.0.1", form.ipEntry.Text)
+                   ' A digit over the whole address starts a new one, in the first octet.
+                   form.ipEntry.SelectionStart = 8
+                   Ui.Click(form.ipEntry)
+                   form.ipEntry.SelectAll()
+                   Assert.False(Ui.Press(form.ipEntry, Keys.D5))
+                   Ui.Press(form.ipEntry, Keys.D2)
+                   Assert.Equal("52.0.0.0", form.ipEntry.Text)
+                   Ui.Enter(form.ipEntry, "127.0.0.1")
 
                    Ui.Enter(form.networkAddrEntry, "7")
                    Ui.Enter(form.networkAddrEntry, "0")
                    Assert.Equal("7", form.networkAddrEntry.Text)
                    Ui.Enter(form.networkAddrEntry, "")
+                   Assert.Equal("7", form.networkAddrEntry.Text)
+                   Ui.Enter(form.networkAddrEntry, "300")
                    Assert.Equal("7", form.networkAddrEntry.Text)
                    Assert.Equal(7, Network.DeviceAddress)
                    form.networkTypeCombo.SelectedIndex = 2
@@ -217,6 +227,10 @@ Public Class NetworkTabTests
                    Ui.Press(form.networkDataBinEntry, Keys.Enter)
                    Assert.Equal(1S, Network.LocalRegisters(41))
                    Assert.Equal("00000000 00000001|1", Ui.RowText(form.networkRegLv, 41))
+                   ' A value past 32767 (a digit typed before the others) puts the register back.
+                   Ui.DoubleClickCell(form.networkRegLv, 41, 2)
+                   Ui.Enter(form.networkDataDecEntry, "91000")
+                   Assert.Equal("1", form.networkDataDecEntry.Text)
                End Sub)
     End Sub
 

@@ -79,6 +79,8 @@ Public Class SerialTabTests
                    Assert.Equal("9", form.serialAddrEntry.Text)
                    Ui.Enter(form.serialAddrEntry, "")
                    Assert.Equal("9", form.serialAddrEntry.Text)
+                   Ui.Enter(form.serialAddrEntry, "300")
+                   Assert.Equal("9", form.serialAddrEntry.Text)
                    Assert.Equal(9, Serial.DeviceAddress)
                    Ui.Enter(form.sAutoIntervalEntry, "4")
                    Ui.Enter(form.sAutoIntervalEntry, "0")
@@ -238,6 +240,9 @@ Public Class SerialTabTests
                    Ui.Enter(form.serialDataDecEntry, "-4343")
                    Assert.Equal(-4343S, Serial.LocalRegisters(43))
                    Assert.Equal("11101111 00001001|-4343", Ui.RowText(form.serialRegLv, 43))
+                   ' A value past 32767 (a digit typed before the others) puts the register back.
+                   Ui.Enter(form.serialDataDecEntry, "91000")
+                   Assert.Equal("-4343", form.serialDataDecEntry.Text)
                End Sub)
     End Sub
 
