@@ -25,7 +25,7 @@ Class NetworkSlaveDatatable
 
             End If
 
-            Network.PrevReadCommand(0) = m_SlaveID + 1
+            Network.PrevReadCommand(0) = m_SlaveID + Math.Max(Network.DeviceAddress, 1)
             Network.PrevReadCommand(1) = startRef
             Network.PrevReadCommand(2) = regArr.Length
 
@@ -56,7 +56,7 @@ Class NetworkSlaveDatatable
 
             End If
 
-            Network.PrevWriteCommand(0) = m_SlaveID + 1
+            Network.PrevWriteCommand(0) = m_SlaveID + Math.Max(Network.DeviceAddress, 1)
             Network.PrevWriteCommand(1) = startRef
             Network.PrevWriteCommand(2) = regArr.Length
 

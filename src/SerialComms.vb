@@ -43,9 +43,9 @@ Class SerialSlaveDatatable
 
             End If
 
-            ' m_SlaveID + 1 equals the bus address when all tables are registered from address
-            ' 1 (DeviceAddress 0).
-            Serial.PrevReadCommand(0) = m_SlaveID + 1
+            ' The tables are registered from DeviceAddress, or from address 1 when it is 0, so
+            ' this is the bus address that was asked.
+            Serial.PrevReadCommand(0) = m_SlaveID + Math.Max(Serial.DeviceAddress, 1)
             Serial.PrevReadCommand(1) = startRef
             Serial.PrevReadCommand(2) = regArr.Length
 
@@ -87,7 +87,7 @@ Class SerialSlaveDatatable
 
             End If
 
-            Serial.PrevWriteCommand(0) = m_SlaveID + 1
+            Serial.PrevWriteCommand(0) = m_SlaveID + Math.Max(Serial.DeviceAddress, 1)
             Serial.PrevWriteCommand(1) = startRef
             Serial.PrevWriteCommand(2) = regArr.Length
 

@@ -247,7 +247,7 @@ Public Class NetworkTabTests
                    Assert.Equal(0, master.readMultipleRegisters(9, 50, regs))
                    Assert.Equal(500S, regs(0))
                    Assert.True(Ui.WaitFor(Function() form.netSlaveRregNum.Text = "50"))
-                   Assert.Equal({"1", "2"}, {form.netSlaveRadd.Text, form.netSlaveRnumReg.Text})
+                   Assert.Equal({"9", "2"}, {form.netSlaveRadd.Text, form.netSlaveRnumReg.Text})
 
                    Assert.Equal(0, master.writeSingleRegister(9, 52, 77))
                    Assert.True(Ui.WaitFor(Function() form.networkRegLv.Items(52).SubItems(2).Text = "77"))

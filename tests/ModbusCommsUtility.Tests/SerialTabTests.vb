@@ -261,7 +261,7 @@ Public Class SerialTabTests
                    Assert.Equal(0, master.readMultipleRegisters(6, 80, regs))
                    Assert.Equal(800S, regs(0))
                    Assert.True(Ui.WaitFor(Function() form.serSlaveRregNum.Text = "80"))
-                   Assert.Equal({"1", "3"}, {form.serSlaveRadd.Text, form.serSlaveRnumReg.Text})
+                   Assert.Equal({"6", "3"}, {form.serSlaveRadd.Text, form.serSlaveRnumReg.Text})
                    Assert.Equal(0, master.writeSingleRegister(6, 82, 88))
                    Assert.True(Ui.WaitFor(Function() form.serialRegLv.Items(82).SubItems(2).Text = "88"))
                    Assert.Equal({"82", "1", "88"}, {form.serSlaveWregNum.Text, form.serSlaveWnumReg.Text, form.serSlaveWdataLv.Items(0).Text})
