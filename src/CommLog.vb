@@ -104,6 +104,12 @@ Public Class CommLog
 
         Catch ex As Exception
             ErrorChk.showError("CommLog LogSerialCommsInfo", ex.Message.ToString())
+            ' A failed row still releases the file. Closing flushes, so it can fail as well; that
+            ' failure is dropped, so the caller's worker goes on.
+            Try
+                If Not (m_Writer Is Nothing) Then m_Writer.Close()
+            Catch
+            End Try
         End Try
 
     End Sub
@@ -153,6 +159,12 @@ Public Class CommLog
 
         Catch ex As Exception
             ErrorChk.showError("CommLog LogNetworkCommsInfo", ex.Message.ToString())
+            ' A failed row still releases the file. Closing flushes, so it can fail as well; that
+            ' failure is dropped, so the caller's worker goes on.
+            Try
+                If Not (m_Writer Is Nothing) Then m_Writer.Close()
+            Catch
+            End Try
         End Try
 
     End Sub
