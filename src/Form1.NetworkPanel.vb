@@ -3,6 +3,66 @@ Partial Public Class Form1
 
     ' ******* NETWORK COMPONENTS ******* '
 
+    Private Function GetIPv4Address() As String
+        Try
+            ' Returned when no IPv4 address is found.
+            GetIPv4Address = "0.0.0.0"
+            Dim strHostName As String = System.Net.Dns.GetHostName()
+            Dim iphe As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(strHostName)
+            For Each ipheal As System.Net.IPAddress In iphe.AddressList
+                ' InterNetwork is the IPv4 family; the first IPv4 address in the list is returned
+                ' and IPv6 addresses are skipped.
+                If ipheal.AddressFamily.ToString() = "InterNetwork" Then
+                    Return ipheal.ToString()
+                End If
+            Next
+        Catch ex As Exception
+            showError("Form1 GetIPv4Address", ex.Message.ToString, "")
+            Return "0.0.0.0"
+        End Try
+    End Function
+    Private Sub networkTypeCombo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles networkTypeCombo.SelectedIndexChanged
+        Try
+            Select Case networkTypeCombo.SelectedIndex
+                Case 1 ' Master
+                    ' A master edits the address it connects to; a slave shows its own IPv4
+                    ' address, which cannot be edited.
+                    ipEntry.Enabled = True
+                    ipEntry.Text = Network.IpAddress
+                    networkSlavePan.Visible = False
+                    networkMasterPan.Visible = True
+                    nComLogCB.Visible = True
+                    nAutoIntervalLab.Visible = True
+                    nAutoIntervalEntry.Visible = True
+                Case 2 ' Slave
+                    ipEntry.Enabled = False
+                    ipEntry.Text = GetIPv4Address()
+                    networkMasterPan.Visible = False
+                    networkSlavePan.Visible = True
+                    nComLogCB.Visible = False
+                    nAutoIntervalLab.Visible = False
+                    nAutoIntervalEntry.Visible = False
+                Case Else
+                    ' Any other index hides both panels and the master-only controls, and leaves
+                    ' the IP box as it was.
+                    networkMasterPan.Visible = False
+                    networkSlavePan.Visible = False
+                    nComLogCB.Visible = False
+                    nAutoIntervalLab.Visible = False
+                    nAutoIntervalEntry.Visible = False
+            End Select
+        Catch ex As Exception
+            showError("Form1 networkTypeCombo_SelectedIndexChanged", ex.Message.ToString, "")
+        End Try
+    End Sub
+    Private Sub ipEntry_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ipEntry.Click
+        Try
+            ipSelectOctet(ipEntry.SelectionStart)
+        Catch ex As Exception
+            showError("Form1 ipEntry_Click", ex.Message.ToString, "")
+        End Try
+    End Sub
+
     ' Digit character of a number key (top row or numeric keypad)
     Private Function keyDigit(ByVal key As Keys) As String
         ' Numpad key codes are not digit characters, so they are shifted onto Keys.D0, whose code
@@ -704,6 +764,29 @@ Partial Public Class Form1
         End Try
     End Sub
 
+    '---------------------------------------------------------------------------
+    ' MASTER CONTROLS - networkDataBinEntry GotFocus
+    '---------------------------------------------------------------------------
+    Private Sub networkDataBinEntry_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles networkDataBinEntry.GotFocus
+        Try
+            ' The Win32 caret is hidden so the entry shows no text cursor while it has focus.
+            HideCaret(networkDataBinEntry.Handle)
+        Catch ex As Exception
+            ErrorChk.showError("Form1 networkDataBinEntry_GotFocus", ex.Message.ToString, "")
+        End Try
+    End Sub
+
+    '---------------------------------------------------------------------------
+    ' MASTER CONTROLS - networkDataBinEntry LostFocus
+    '---------------------------------------------------------------------------
+    Private Sub networkDataBinEntry_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles networkDataBinEntry.LostFocus
+        Try
+            ' The entry is visible only while it has focus. Leaving it hides it again.
+            networkDataBinEntry.Hide()
+        Catch ex As Exception
+            ErrorChk.showError("Form1 networkDataBinEntry_LostFocus", ex.Message.ToString, "")
+        End Try
+    End Sub
 #End Region
 
 #End Region

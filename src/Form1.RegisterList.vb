@@ -2,83 +2,6 @@ Option Strict On
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region "Network"
-
-#Region "Network Methods"
-
-    Private Sub updateNetworkMaster()
-        Try
-            ' A non-zero first slot marks a new master write. It is reset to zero after copying so
-            ' the same write is shown only once.
-            If Network.PrevWriteCommand(0) <> 0 Then
-                F_netMasterWriteCommand(0) = Network.PrevWriteCommand(0)
-                F_netMasterWriteCommand(1) = Network.PrevWriteCommand(1)
-                F_netMasterWriteCommand(2) = Network.PrevWriteCommand(2)
-                netMasterWadd.Text = F_netMasterWriteCommand(0).ToString
-                netMasterWregNum.Text = F_netMasterWriteCommand(1).ToString
-                netMasterWvalue.Text = F_netMasterWriteCommand(2).ToString
-                Network.PrevWriteCommand(0) = 0
-            End If
-            If Network.PrevReadCommand(2) <> 0 Then
-                ' Covers registers start through start+count-1. For example, start 10 with count 4
-                ' refreshes rows 10 to 13.
-                For i As Integer = Network.PrevReadCommand(1) To (Network.PrevReadCommand(1) + Network.PrevReadCommand(2) - 1)
-                    updateDataLv(networkRegLv, i, Network.LocalRegisters(i))
-                Next i
-                Network.PrevReadCommand(2) = 0
-            End If
-            If F_networkAutoRead = True Then
-                F_netUpdateTickCount += 1
-                If F_netUpdateTickCount >= F_netReadTickInterval Then
-                    F_netUpdateTickCount = 0
-                    ' Copies only when the count slot is zero, so a non-zero request already there
-                    ' is not overwritten.
-                    If Network.MasterReadCommand(2) = 0 Then
-                        Network.MasterReadCommand(0) = F_netMasterReadCommand(0)
-                        Network.MasterReadCommand(1) = F_netMasterReadCommand(1)
-                        Network.MasterReadCommand(2) = F_netMasterReadCommand(2)
-                    End If
-                End If
-            End If
-        Catch ex As Exception
-            ErrorChk.showError("Form1 updateNetworkMaster", ex.Message.ToString, "")
-        End Try
-    End Sub
-    Private Sub updateNetworkSlave()
-        Try
-            ' In slave mode the register count, not the first slot, marks a new write. It is
-            ' cleared once the rows are listed.
-            If Network.PrevWriteCommand(2) <> 0 Then
-                netSlaveWadd.Text = Network.PrevWriteCommand(0).ToString
-                netSlaveWregNum.Text = Network.PrevWriteCommand(1).ToString
-                netSlaveWnumReg.Text = Network.PrevWriteCommand(2).ToString
-                netSlaveWdataLv.SuspendLayout()
-                netSlaveWdataLv.Items.Clear()
-                For i As Integer = Network.PrevWriteCommand(1) To (Network.PrevWriteCommand(1) + Network.PrevWriteCommand(2) - 1)
-                    Dim item = New ListViewItem(Network.LocalRegisters(i).ToString)
-                    netSlaveWdataLv.Items.Add(item)
-                    updateDataLv(networkRegLv, i, Network.LocalRegisters(i))
-                Next i
-                netSlaveWdataLv.ResumeLayout()
-                Network.PrevWriteCommand(2) = 0
-            End If
-            If Network.PrevReadCommand(2) <> 0 Then
-                netSlaveRadd.Text = Network.PrevReadCommand(0).ToString
-                netSlaveRregNum.Text = Network.PrevReadCommand(1).ToString
-                netSlaveRnumReg.Text = Network.PrevReadCommand(2).ToString
-                If networkRegLv.Items.Count < Network.LocalRegisters.Length Then
-                    For i As Integer = networkRegLv.Items.Count - 1 To (Network.LocalRegisters.Length - 1)
-                        updateDataLv(networkRegLv, i, Network.LocalRegisters(i))
-                    Next i
-                End If
-                Network.PrevReadCommand(2) = 0
-            End If
-        Catch ex As Exception
-            ErrorChk.showError("Form1 updateNetworkSlave", ex.Message.ToString, "")
-            ' Balances the SuspendLayout above if the loop throws partway.
-            netSlaveWdataLv.ResumeLayout()
-        End Try
-    End Sub
     ''' <summary>
     ''' The list row index equals the register number, so missing rows up to regNum are added first.
     ''' </summary>
@@ -170,10 +93,5 @@ Partial Public Class Form1
             Return 0
         End Try
     End Function
-#End Region
-
-
-#End Region
-
 
 End Class

@@ -483,4 +483,61 @@ Partial Public Class Form1
         End Try
     End Sub
 
+#Region " Main relay value write "
+    Private Sub serialDataBinEntry_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles serialDataBinEntry.KeyDown
+        Try
+            Dim value As Short
+            Select Case e.KeyCode
+                Case Keys.Enter ' Accept value and send write
+                    ' Spaces are removed before conversion, so the bits may be shown in groups.
+                    ' With no row selected, SelectedIndices(0) throws and the Catch reports it;
+                    ' nothing is written.
+                    value = BinaryToShort(serialDataBinEntry.Text.Replace(" ", ""))
+                    If serialTypeCombo.SelectedIndex = 1 Then
+                        ' Master write
+                        F_serMasterWriteCommand(1) = serialRegLv.SelectedIndices(0)
+                        F_serMasterWriteCommand(2) = value
+                        serialMasterWrite()
+                    Else
+                        ' All other communications
+                        Serial.LocalRegisters(serialRegLv.SelectedIndices(0)) = value
+                        updateDataLv(serialRegLv, serialRegLv.SelectedIndices(0), value)
+                    End If
+                    ' Suppressing the key keeps Enter from reaching the box.
+                    e.SuppressKeyPress = True
+                    serialDataBinEntry.Hide()
+                Case Keys.Escape
+                    e.SuppressKeyPress = True
+                    serialDataBinEntry.Hide()
+                Case Else
+                    ' Every other key is swallowed, so the box cannot be typed into; only Enter
+                    ' and Escape act on it.
+                    e.SuppressKeyPress = True
+                    Beep()
+            End Select
+        Catch ex As Exception
+            showError("Form1 serialDataBinEntry_KeyDown", ex.Message.ToString, "")
+        End Try
+    End Sub
+    Private Sub serialDataBinEntry_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles serialDataBinEntry.GotFocus
+        ' The caret is made again each time the box gains focus, so it must be hidden on every
+        ' GotFocus, not once.
+        Try
+            ' Hide caret form textbox used for register data entry
+            HideCaret(serialDataBinEntry.Handle)
+        Catch ex As Exception
+            showError("Form1 serialDataBinEntry_GotFocus", ex.Message.ToString, "")
+        End Try
+    End Sub
+    Private Sub serialDataBinEntry_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles serialDataBinEntry.LostFocus
+        ' Leaving the box closes it without writing, the same as Escape.
+        Try
+            ' Relay value box focus handling
+            serialDataBinEntry.Hide()
+        Catch ex As Exception
+            showError("Form1 serialDataBinEntry_LostFocus", ex.Message.ToString, "")
+        End Try
+    End Sub
+#End Region
+
 End Class

@@ -89,4 +89,80 @@ Partial Public Class Form1
     ''' </summary>
     Dim F_serUpdateTickCount As Integer
     Dim F_netUpdateTickCount As Integer
+
+#Region " FORM CONTROL "
+
+    '===========================================================================
+    '    FORM LOAD
+    '===========================================================================
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+            '------------------------------------------------
+            ' INIT SERIAL GUI
+            '------------------------------------------------
+            serialTypeCombo.SelectedIndex = 0
+            portCombo.SelectedIndex = 0
+            baudCombo.SelectedIndex = 0
+            parityCombo.SelectedIndex = 0
+
+            Serial.DeviceAddress = 1
+            serialAddrEntry.Text = Serial.DeviceAddress.ToString
+            serMasterRregNum.Text = "0"
+            ' A count of 1 is the default, since a zero read count means "nothing pending".
+            F_serMasterReadCommand(2) = 1
+            serMasterRnumReg.Text = F_serMasterReadCommand(2).ToString
+
+            '--- make sure all registers are initialized to 0
+            Dim i As Integer
+            serialRegLv.BeginUpdate()
+            For i = 0 To UBound(Serial.LocalRegisters)
+                updateDataLv(serialRegLv, i, 0)
+            Next i
+            serialRegLv.EndUpdate()
+
+            '------------------------------------------------
+            ' INIT NETWORK GUI
+            '------------------------------------------------
+            networkTypeCombo.SelectedIndex = 0
+
+            Network.IpAddress = "0.0.0.0"
+            ipEntry.Text = Network.IpAddress
+            Network.DeviceAddress = 1
+            networkAddrEntry.Text = Network.DeviceAddress.ToString
+            netMasterRregNum.Text = "0"
+            ' The default count is 1 because validation rejects a count of 0.
+            F_netMasterReadCommand(2) = 1
+            netMasterRnumReg.Text = F_netMasterReadCommand(2).ToString
+
+            '--- make sure all registers are initialized to 0
+            networkRegLv.BeginUpdate()
+            For i = 0 To UBound(Network.LocalRegisters)
+                updateDataLv(networkRegLv, i, 0)
+            Next i
+            networkRegLv.EndUpdate()
+
+            ' The timer is enabled only after all controls and defaults are set, because every
+            ' tick reads the combo boxes and the register lists.
+            guiTimer.Enabled = True
+        Catch ex As Exception
+            ErrorChk.showError("Form1 Form1_Load", ex.Message.ToString, "")
+        End Try
+    End Sub
+
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' The timer is stopped first so no tick updates controls or restarts a shutdown while the
+        ' form is closing.
+        guiTimer.Enabled = False
+        ' The close is cancelled while either server thread is running. ShutdownServer is called
+        ' on both, including the one that is not running.
+        If Serial.SerialThreadRunning Or Network.NetworkThreadRunning Then
+            e.Cancel = True
+            Serial.ShutdownServer()
+            Network.ShutdownServer()
+        End If
+        ' Mono raises FormClosing again from Application.Exit; only the first close calls it.
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
+    End Sub
+
+#End Region
 End Class
