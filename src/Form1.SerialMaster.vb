@@ -1,15 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Properties"
-#End Region
-
-#Region " Controls "
-#End Region
-
-#Region " Caret hide/display "
-#End Region
-
 #Region " Master - Read Command Registers - Register number "
     Private Sub serMasterRregNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles serMasterRregNum.Click
         Try

@@ -2,7 +2,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     '==========================================================================================================
-    ' Form1 Part5 - Contains the sub routines for the GUI elements on the Serial Communications Panel.
+    ' Form1 - Contains the sub routines for the GUI elements on the Serial Communications Panel.
     '==========================================================================================================
 
 
