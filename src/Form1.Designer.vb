@@ -66,7 +66,7 @@ Partial Class Form1
     Friend WithEvents serServerStatusHeadLab As System.Windows.Forms.Label
     Friend WithEvents serSingleWriteBtn As System.Windows.Forms.Button
     Friend WithEvents netServerStatusLab As System.Windows.Forms.Label
-    Friend WithEvents serNetworkStatusHeadLab As System.Windows.Forms.Label
+    Friend WithEvents netServerStatusHeadLab As System.Windows.Forms.Label
     Friend WithEvents networkDataGb As System.Windows.Forms.GroupBox
     Friend WithEvents networkDataBinEntry As System.Windows.Forms.TextBox
     Friend WithEvents networkDataDecEntry As System.Windows.Forms.TextBox
@@ -206,7 +206,7 @@ Partial Class Form1
         Me.ColumnHeader6 = New System.Windows.Forms.ColumnHeader
         Me.ColumnHeader7 = New System.Windows.Forms.ColumnHeader
         Me.netServerStatusLab = New System.Windows.Forms.Label
-        Me.serNetworkStatusHeadLab = New System.Windows.Forms.Label
+        Me.netServerStatusHeadLab = New System.Windows.Forms.Label
         Me.networkServerGb = New System.Windows.Forms.GroupBox
         Me.nComLogCB = New System.Windows.Forms.CheckBox
         Me.ipEntry = New System.Windows.Forms.TextBox
@@ -858,7 +858,7 @@ Partial Class Form1
         Me.networkTab.Controls.Add(Me.networkMasterPan)
         Me.networkTab.Controls.Add(Me.networkDataGb)
         Me.networkTab.Controls.Add(Me.netServerStatusLab)
-        Me.networkTab.Controls.Add(Me.serNetworkStatusHeadLab)
+        Me.networkTab.Controls.Add(Me.netServerStatusHeadLab)
         Me.networkTab.Controls.Add(Me.networkServerGb)
         Me.networkTab.Controls.Add(Me.networkSlavePan)
         Me.networkTab.Location = New System.Drawing.Point(4, 25)
@@ -1122,13 +1122,13 @@ Partial Class Form1
         Me.netServerStatusLab.TabIndex = 12
         Me.netServerStatusLab.Text = "Offline"
         '
-        'serNetworkStatusHeadLab
+        'netServerStatusHeadLab
         '
-        Me.serNetworkStatusHeadLab.Location = New System.Drawing.Point(13, 393)
-        Me.serNetworkStatusHeadLab.Name = "serNetworkStatusHeadLab"
-        Me.serNetworkStatusHeadLab.Size = New System.Drawing.Size(96, 23)
-        Me.serNetworkStatusHeadLab.TabIndex = 11
-        Me.serNetworkStatusHeadLab.Text = "Server Status:"
+        Me.netServerStatusHeadLab.Location = New System.Drawing.Point(13, 393)
+        Me.netServerStatusHeadLab.Name = "netServerStatusHeadLab"
+        Me.netServerStatusHeadLab.Size = New System.Drawing.Size(96, 23)
+        Me.netServerStatusHeadLab.TabIndex = 11
+        Me.netServerStatusHeadLab.Text = "Server Status:"
         '
         'networkServerGb
         '

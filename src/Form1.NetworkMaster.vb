@@ -289,7 +289,7 @@ Partial Public Class Form1
                     Exit Sub
                 Case Keys.Enter, Keys.Return
                     '--- ENTER
-                    If Not validatenetMasterWregNum() Then
+                    If Not validateNetMasterWregNum() Then
                         e.Handled = True
                         netMasterWregNum.SelectAll()
                         Exit Sub
