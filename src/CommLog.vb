@@ -91,7 +91,7 @@ Public Class CommLog
 
                 For i As Integer = 0 To UBound(theData, 1)
                     ' Values are logged signed, so a register holding 0xFFFF appears as -1.
-                    writeString = writeString + "," + CStr(CInt(theData(i)))
+                    writeString = writeString + "," + CStr(theData(i))
                 Next
             Else
                 writeString = writeString + "  NumReg:1)," + theCommand(2).ToString()
@@ -146,7 +146,7 @@ Public Class CommLog
                 writeString = writeString + "  NumReg:" + theCommand(2).ToString() + ")"
 
                 For i As Integer = 0 To UBound(theData, 1)
-                    writeString = writeString + "," + CStr(CInt(theData(i)))
+                    writeString = writeString + "," + CStr(theData(i))
                 Next
             Else
                 writeString = writeString + "  NumReg:1)," + theCommand(2).ToString()

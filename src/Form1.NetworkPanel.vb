@@ -454,9 +454,9 @@ Partial Public Class Form1
                         If Network.DeviceAddress < 1 Then frmMsgBox.ShowDialog("Device address cannot be zero (0).") : Exit Sub
 
                         ' Allow  master write "Send" functions to read the address of the network master device.
-                        F_netMasterReadCommand(0) = CShort(Network.DeviceAddress)
+                        F_netMasterReadCommand(0) = Network.DeviceAddress
                         netMasterRadd.Text = F_netMasterReadCommand(0).ToString
-                        F_netMasterWriteCommand(0) = CShort(Network.DeviceAddress)
+                        F_netMasterWriteCommand(0) = Network.DeviceAddress
                         netMasterWadd.Text = F_netMasterWriteCommand(0).ToString
                         CommLog.NetworkLogFileEnabled = nComLogCB.Checked
                         ' If startup throws, the catch skips lockNetworkSettings, so the settings

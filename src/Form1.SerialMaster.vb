@@ -31,7 +31,7 @@ Partial Public Class Form1
                     e.SuppressKeyPress = True
                     serMasterRregNumHead.Focus()
                 ' Key codes 48 to 57 are the top-row digits and 96 to 105 the number pad digits.
-                Case 48 To 57, 96 To 105 ' 0-9, number pad 0-9 input
+                Case Keys.D0 To Keys.D9, Keys.NumPad0 To Keys.NumPad9 ' 0-9, number pad 0-9 input
                     ' When the whole text is selected the digit replaces it, so no range check is
                     ' needed. An empty box also passes here, because both lengths are zero.
                     If serMasterRregNum.SelectionLength = serMasterRregNum.TextLength Then Exit Sub ' Allow overwrite by entering number: select all then first number entered should overwrite
@@ -131,7 +131,7 @@ Partial Public Class Form1
                 Case Keys.Escape
                     e.SuppressKeyPress = True
                     serMasterRnumRegHead.Focus()
-                Case 48 To 57, 96 To 105 ' 0-9, number pad 0-9 input
+                Case Keys.D0 To Keys.D9, Keys.NumPad0 To Keys.NumPad9 ' 0-9, number pad 0-9 input
                     If serMasterRnumReg.SelectionLength = serMasterRnumReg.TextLength Then Exit Sub ' Allow overwrite by entering number: select all then first number entered should overwrite
                     ' The count box takes at most three digits, so typing never goes past 999 even
                     ' when the start would allow more.
@@ -260,7 +260,7 @@ Partial Public Class Form1
                 Case Keys.Escape
                     e.SuppressKeyPress = True
                     serMasterWregNumHead.Focus()
-                Case 48 To 57, 96 To 105 ' 0-9, number pad 0-9 input
+                Case Keys.D0 To Keys.D9, Keys.NumPad0 To Keys.NumPad9 ' 0-9, number pad 0-9 input
                     If serMasterWregNum.SelectionLength = serMasterWregNum.TextLength Then Exit Sub ' Allow overwrite by entering number: select all then first number entered should overwrite
                     If serMasterWregNum.TextLength < 5 Then
                         value = CInt(serMasterWregNum.Text & keyDigit(e.KeyCode))
@@ -360,7 +360,7 @@ Partial Public Class Form1
                     ' digit.
                     serMasterWvalue.SelectionStart = serMasterWvalue.TextLength
                     e.SuppressKeyPress = True
-                Case 48 To 57, 96 To 105 ' 0-9, number pad 0-9 input
+                Case Keys.D0 To Keys.D9, Keys.NumPad0 To Keys.NumPad9 ' 0-9, number pad 0-9 input
                     If serMasterWvalue.SelectionLength = serMasterWvalue.TextLength Then Exit Sub ' Allow overwrite by entering number: select all then first number entered should overwrite
                     ' No length limit here; the signed 16-bit range is checked on the number
                     ' itself. Example: "3276" plus "8" gives 32768 and is clamped to 32767.

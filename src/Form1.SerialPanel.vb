@@ -68,7 +68,7 @@ Partial Public Class Form1
                 Case System.Windows.Forms.Keys.Escape
                     e.SuppressKeyPress = True
                     serialAddrEntryHeadLab.Focus()
-                Case 48 To 57, 96 To 105      'Numbers and Numpad numbers
+                Case System.Windows.Forms.Keys.D0 To System.Windows.Forms.Keys.D9, System.Windows.Forms.Keys.NumPad0 To System.Windows.Forms.Keys.NumPad9      'Numbers and Numpad numbers
                     ' When the whole text is selected, the key replaces it with one digit, so no
                     ' range check is needed.
                     If serialAddrEntry.SelectionLength = serialAddrEntry.TextLength Then Exit Select
@@ -163,7 +163,7 @@ Partial Public Class Form1
                 Case System.Windows.Forms.Keys.Escape
                     e.SuppressKeyPress = True
                     sAutoIntervalLab.Focus()
-                Case 48 To 57, 96 To 105      'Numbers and Numpad numbers
+                Case System.Windows.Forms.Keys.D0 To System.Windows.Forms.Keys.D9, System.Windows.Forms.Keys.NumPad0 To System.Windows.Forms.Keys.NumPad9      'Numbers and Numpad numbers
                     If sAutoIntervalEntry.SelectionLength = sAutoIntervalEntry.TextLength Then Exit Select
                     ' Same rule as the address entry: at most three digits, and anything over 900
                     ' is clamped to "900".
@@ -402,7 +402,7 @@ Partial Public Class Form1
                     End If
                     serialDataDecEntry.SelectionStart = serialDataDecEntry.TextLength
                     e.SuppressKeyPress = True
-                Case 48 To 57, 96 To 105      'Numbers and Numpad numbers
+                Case System.Windows.Forms.Keys.D0 To System.Windows.Forms.Keys.D9, System.Windows.Forms.Keys.NumPad0 To System.Windows.Forms.Keys.NumPad9      'Numbers and Numpad numbers
                     If serialDataDecEntry.SelectionLength = serialDataDecEntry.Text.Length Then Exit Select    'All selected
                     'Check range
                     Dim testValue As Integer
